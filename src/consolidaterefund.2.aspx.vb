@@ -36,7 +36,7 @@ Partial Class OP_ConsolidateRefund
                 hdnFinYear.Value = GetFinYear()
                 hdnedit.Value = "S"
                 LoadAuthority(Session("UserCode").ToString())
-                objGen.RunScript(Me, "$('#btnPrint').css('display', 'none'); $('#btnCancel').css('display', 'none');", True)
+                objGen.RunScript(Me, "$('#btnprint').css('display', 'none'); $('#btnCancel').css('display', 'none');", True)
                 lblrefundno.InnerText = New Cylaza.Mediware.CAS.Domain.OPConsolidateRefundBLL().GetRefundNo(Session("BLCode"), ddlBill.SelectedValue)
                 Dim StrDate As String = New Cylaza.Mediware.CAS.Domain.OPConsolidateRefundBLL().GetDate()
                 Dim refdate As Date = Nothing

@@ -1,7 +1,7 @@
 #Region "NameSpace"
 
-Imports Cylaza.Sysatro.CAS.Domain
-Imports Cylaza.Sysatro.CAS.Core
+Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Mediware.CAS.Core
 Imports System
 Imports System.Data
 Imports System.Drawing

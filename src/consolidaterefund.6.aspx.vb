@@ -180,4 +180,35 @@ Partial Public Class OP_ConsolidateRefund
         End Try
     End Function
 
+    ''' <summary>
+    ''' Shared page method behind Show in the search box: the consolidated refunds of this hospital with
+    ''' the refund number or patient ID given, or, when neither is given, of the refund date, as a table
+    ''' whose rows carry their ROC_SLNO for btnView.
+    ''' </summary>
+    <WebMethod()>
+    Public Shared Function SearchRefund(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
+        Dim genFun As New GenFunction
+        Try
+            Dim dtoHospital As HospitalDto = New HospitalBLL().Retrieve(New Criteria())(0)
+            Dim dt As DataTable = New OPConsolidateRefundBLL().SearchRefund(HttpContext.Current.Session("HoCode").ToString(), paramData("refdate"), paramData("refundno"), paramData("ptno"))
+            Dim sb As New System.Text.StringBuilder
+            sb.AppendLine("<table id='grdsearch' border='0' cellpadding='4' cellspacing='0' class='CommonTable dataTable' style='margin-left: 0px; width:100%;'>")
+            sb.AppendLine("<thead><tr role='row'><th class='TAL'>Sl#</th><th class='TAL'>Refund #</th><th class='TAL'>Refund Date</th><th class='TAL'>Patient</th><th class='TAR'>Amount</th><th class='TAC'>Cancelled</th></tr></thead><tbody>")
+            For i As Integer = 0 To dt.Rows.Count - 1
+                sb.AppendLine("<tr class='searchrow'><td class='TAL'>" & (i + 1).ToString() & "<input type='hidden' class='hdnsearchrocslno' value='" & HttpUtility.HtmlEncode(dt.Rows(i)("ROC_SLNO").ToString()) & "' /></td>")
+                sb.AppendLine("<td class='TAL'>" & HttpUtility.HtmlEncode(dt.Rows(i)("RO_NO").ToString()) & "</td><td class='TAL'>" & genFun.GetDateString(dt.Rows(i)("ROD_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
+                sb.AppendLine("<td class='TAL'>" & HttpUtility.HtmlEncode(dt.Rows(i)("PT_NO").ToString() & " " & dt.Rows(i)("PTC_PTNAME").ToString()) & "</td>")
+                sb.AppendLine("<td class='TAR'>" & FormatNumber(dt.Rows(i)("AMOUNT").ToString(), dtoHospital.HospitalDecimal, TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                sb.AppendLine("<td class='TAC'>" & IIf(dt.Rows(i)("ROC_CANCEL").ToString() = "C", "Yes", "No") & "</td></tr>")
+            Next
+            sb.AppendLine("</tbody></table>")
+            Dim result As New Dictionary(Of String, String)
+            result.Add("refundlist", sb.ToString())
+            Return result
+        Catch ex As Exception
+            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            Return Nothing
+        End Try
+    End Function
+
 End Class

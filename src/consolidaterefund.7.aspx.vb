@@ -1,6 +1,6 @@
 Imports System.Web.Services
-Imports Cylaza.Sysatro.CAS.Core
-Imports Cylaza.Sysatro.CAS.Domain
+Imports Cylaza.Mediware.CAS.Core
+Imports Cylaza.Mediware.CAS.Domain
 Imports System.Data.SqlClient
 Imports System.Web.Services.Protocols
 

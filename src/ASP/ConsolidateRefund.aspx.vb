@@ -6,6 +6,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScopeAttribute()>
 Public Class op_consolidaterefund_aspx
     Inherits Global.OP_ConsolidateRefund
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' Shared by every instance of the page. Only the first instance constructed in the application

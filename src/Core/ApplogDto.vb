@@ -1,0 +1,23 @@
+Namespace Cylaza.Mediware.CAS.Core
+
+    ''' <summary>One entry of the application log: who changed which document, how and why.</summary>
+    Public Class ApplogDto
+        Public Property APC_ACTION As String
+        Public Property APC_AFTER As String
+        Public Property APC_BEFORE As String
+        Public Property APC_DOCNO As String
+        Public Property APC_MACHINE As String
+        Public Property APC_MODULE As String
+        Public Property APC_MODULEFROM As String
+        Public Property APC_OSUSER As String
+        Public Property APC_REASON As String
+        Public Property APC_TYPE As String
+        Public Property APD_DOCDATE As Date
+        Public Property CREATED_US_CODE As String
+        Public Property DA_CODE As String
+        Public Property PT_NO As String
+        Public Property US_CODE As String
+        Public Property apc_mhcode As String
+    End Class
+
+End Namespace
