@@ -241,8 +241,8 @@ Namespace Cylaza.Mediware.CAS.Domain
         ''' "D" the application log, in one transaction. False, with nothing written, when any of it fails.
         ''' </summary>
         Public Function SaveOPBillRefund(ByVal list As List(Of OPConsolidateRefundDto), ByVal applog As ApplogDto, ByVal mode As String) As Boolean
-            Using conn As NpgsqlConnection = Db.Open(), tx As NpgsqlTransaction = conn.BeginTransaction()
-                Try
+            Return InTransaction(
+                Sub(conn As NpgsqlConnection, tx As NpgsqlTransaction)
                     For Each dto As OPConsolidateRefundDto In list
                         Select Case dto.DetailsType
                             Case "Saved"
@@ -294,28 +294,31 @@ Namespace Cylaza.Mediware.CAS.Domain
                             applog.APC_ACTION, applog.APC_AFTER, applog.PT_NO, applog.US_CODE, applog.APC_REASON, applog.DA_CODE,
                             applog.CREATED_US_CODE, applog.apc_mhcode, applog.APC_MACHINE, applog.APC_OSUSER, applog.APC_MODULEFROM)
                     End If
-                    tx.Commit()
-                    Return True
-                Catch ex As Exception
-                    tx.Rollback()
-                    Return False
-                End Try
-            End Using
+                End Sub)
         End Function
 
         ''' <summary>Cancels the pending refund lines of the list (RFC_SLNO of billtype BL or RP) in one transaction.</summary>
         Public Function CancelPartialBill(ByVal list As List(Of OPConsolidateRefundDto)) As Boolean
-            Using conn As NpgsqlConnection = Db.Open(), tx As NpgsqlTransaction = conn.BeginTransaction()
-                Try
+            Return InTransaction(
+                Sub(conn As NpgsqlConnection, tx As NpgsqlTransaction)
                     For Each dto As OPConsolidateRefundDto In list
                         If String.IsNullOrWhiteSpace(dto.RFC_SLNO) Then Continue For
                         Run(conn, tx, "update refund_line l set rfc_cancel = 'C' where l.rfc_slno = @p0 and l.billmode = @p1 and " & Pending,
                             dto.RFC_SLNO, dto.billtype)
                     Next
+                End Sub)
+        End Function
+
+        ''' <summary>Runs the work in one transaction: True once committed; False, logged and rolled back, when it fails.</summary>
+        Private Shared Function InTransaction(work As Action(Of NpgsqlConnection, NpgsqlTransaction)) As Boolean
+            Using conn As NpgsqlConnection = Db.Open(), tx As NpgsqlTransaction = conn.BeginTransaction()
+                Try
+                    work(conn, tx)
                     tx.Commit()
                     Return True
                 Catch ex As Exception
                     tx.Rollback()
+                    Call New GenFunction().AddToLogFile("Method : InTransaction , Exception: " & ex.Message, ex, "", "")
                     Return False
                 End Try
             End Using
