@@ -3,6 +3,7 @@
 # stubs/sample-data.sql), a build of src/ when src/bin/App.dll is missing or older than the code,
 # Debian's fastcgi-mono-server4 serving src/ as the application root on 127.0.0.1:9100, and nginx
 # in front of it on 127.0.0.1:8080 (scripts/nginx.conf). Prints the address to open.
+# The host reads the database cas from src/web.config whatever CAS_CONNECTION says (tests set it).
 # Run again to restart; `scripts/start.sh stop` stops what it started. Pids and logs: /tmp/cas-host.
 set -euo pipefail
 cd "$(dirname "$0")/.."
@@ -45,15 +46,16 @@ if [ ! -f src/bin/App.dll ] || [ -n "$(find src stubs -path src/obj -prune -o \(
   dotnet build src/App.vbproj > "$RUN/build.log" 2>&1 || { tail -n 30 "$RUN/build.log"; exit 1; }
 fi
 
-MONO_IOMAP=all setsid fastcgi-mono-server4 --applications=/:"$ROOT/src" --socket=tcp:127.0.0.1:9100 \
+env -u CAS_CONNECTION MONO_IOMAP=all setsid fastcgi-mono-server4 --applications=/:"$ROOT/src" --socket=tcp:127.0.0.1:9100 \
   --logfile="$RUN/mono.log" --loglevels=Standard < /dev/null > "$RUN/mono.out" 2>&1 &
 echo $! > "$RUN/mono.pid"
 nginx -p "$ROOT/" -c scripts/nginx.conf -e "$RUN/nginx-error.log"
 
 for _ in $(seq 120); do
-  # the page answers: signed out, it sends the browser to the sign-in stand-in
-  code=$(curl -s -o /dev/null -w '%{http_code}' "$URL/OP/ConsolidateRefund.aspx" || true)
-  if [ "$code" = "200" ] || [ "$code" = "302" ]; then
+  # the page answers a page method through nginx
+  code=$(curl -s -o /dev/null -w '%{http_code}' -H 'Content-Type: application/json' -d '{"paramData":{"SwCode":"7"}}' \
+    "$URL/OP/ConsolidateRefund.aspx/GetSwipeMachine" || true)
+  if [ "$code" = "200" ]; then
     echo "Open $URL/SignIn.aspx (sign in as ADMIN; no password)"
     exit 0
   fi
