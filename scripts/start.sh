@@ -42,7 +42,7 @@ stop_web
 if ! pg_isready -q -h 127.0.0.1 -p 5433; then touch "$RUN/pg.started"; fi
 bash scripts/db.sh cas:stubs/sample-data.sql
 
-if [ ! -f src/bin/App.dll ] || [ -n "$(find src stubs -path src/obj -prune -o \( -name '*.vb' -o -name '*.vbproj' -o -name '*.res' \) -newer src/bin/App.dll -print | head -n 1)" ]; then
+if [ ! -f src/bin/App.dll ] || [ -n "$(find src stubs -path src/obj -prune -o \( -name '*.vb' -o -name '*.vbproj' -o -name '*.view' -o -name '*.py' \) -newer src/bin/App.dll -print | head -n 1)" ]; then
   dotnet build src/App.vbproj > "$RUN/build.log" 2>&1 || { tail -n 30 "$RUN/build.log"; exit 1; }
 fi
 

@@ -23,8 +23,9 @@ Namespace Cylaza.Mediware.CAS.Domain
     ''' <summary>Swipe machines and discount authorities of the advance and refund screens.</summary>
     Public Class OPAdvanceBLL
 
+        ''' <summary>The machines, each with its code as Bkc_Code, the value the page's list hands to GetDefaultSwipemachine.</summary>
         Public Function GetSwipemachines() As DataTable
-            Return Db.Table("SELECT sw_code, swc_desc, bkc_code FROM swipe_machine ORDER BY swc_desc")
+            Return Db.Table("SELECT swc_desc, sw_code AS bkc_code FROM swipe_machine ORDER BY swc_desc")
         End Function
 
         Public Function GetDiscountAuthority(userCode As String) As DataTable
