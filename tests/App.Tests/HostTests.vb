@@ -49,6 +49,8 @@ Public Class HostTests
         Assert.Matches("^CRC\d{6}$", Find(html, "id=""lblrefundno""[^>]*>([^<]*)<"))
         Assert.Contains(">Medical Superintendent</option>", html)
         Assert.Contains(">HDFC Swipe Machine</option>", html)
+        Assert.Contains("node_modules/jquery/dist/jquery.min.js", html)
+        Assert.Contains("consolref.push('C1'); //CN_CODE", html)
     End Sub
 
     <Fact>
