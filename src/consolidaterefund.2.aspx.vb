@@ -149,7 +149,7 @@ Partial Class OP_ConsolidateRefund
                     st.AppendLine("<thead>")
                     st.AppendLine("<tr role='row'><th class='TAL'>Sl#</th><th class='TAL'> Refund #</th><th class='TAL'> Refund Date</th>")
                     st.AppendLine("<th class='TAR'>Gross Amt</th><th class='TAR'>Discount</th><th class='TAR'>Net Amt</th><th class='TAR'>Patient Refundable</th>")
-                    st.AppendLine("<th class='TAR'>Credit</th><th></th></tr></thead><tbody>")
+                    st.AppendLine("<th class='TAR'>Credit</th></tr></thead><tbody>")
                     For valiter As Integer = 0 To dtcansub.Rows.Count - 1
                         st.AppendLine("<tr> <td class='TAL'>" + (valiter + 1).ToString() + "</td><td class='TAL'>" + dtcansub.Rows(valiter).Item("RF_NO").ToString + "<input type='hidden' runat ='server' id='hdnrfslno' value ='" + dtcansub.Rows(valiter).Item("RFC_SLNO").ToString + "'  /></td>")
                         st.AppendLine("<td class='TAL'>" + CDate(dtcansub.Rows(valiter).Item("RFD_DATE").ToString()).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) + "<input type='hidden' runat ='server' id='hdnmodule' value ='" + dtcansub.Rows(valiter).Item("billmode").ToString + "'  /></td>")
@@ -165,7 +165,7 @@ Partial Class OP_ConsolidateRefund
                 trn.trc_screen = "CRGN"
                 trn.trc_pkslno = _gendt.Rows(0).Item("opc_slno").ToString()
                 trn.trc_MACHINE = _genFun.GetClientIPAddress()
-                trn.trc_OSUSER = Environment.UserName
+                trn.trc_OSUSER = System.Web.HttpContext.Current.Session("UserCode")
                 trn.trc_EDUSCODE = System.Web.HttpContext.Current.Session("UserCode")
                 trn.trn_cur_user = _genFun.GetClientIPAddress()
                 consolrfbll.SaveTransBlock(trn, "D")
@@ -222,6 +222,7 @@ Partial Class OP_ConsolidateRefund
             Return DictRet
         Catch Ex As Exception
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + Ex.Message + " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, Ex, "", "")
+            If _gendt.Rows.Count > 0 Then EndBlock(New Dictionary(Of String, String) From {{"pkslno", _gendt.Rows(0).Item("opc_slno").ToString()}})
             Return Nothing
         End Try
     End Function

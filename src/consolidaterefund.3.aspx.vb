@@ -51,9 +51,9 @@ Partial Class OP_ConsolidateRefund
             End If
             str.AppendLine("<th class='TAR'>Patient Payable</th>")
             str.AppendLine("<th class='TAR'>Credit Amt</th><th class='TAR'>Total Refund</th>")
-            ' This header cell for the action column is always written. Rows add the matching cell
-            ' only when edit is not "View".
-            str.AppendLine("<th></th></tr></thead><tbody>")
+            ' The header cell for the action column, like the rows' matching cell, is written only
+            ' when edit is not "View".
+            str.AppendLine(If(edit <> "View", "<th></th>", "") & "</tr></thead><tbody>")
             ' An empty billtype lists OP bills and then LR bills. "OP" and "LR" list only their
             ' own kind. Any other value leaves the body empty and the returned bill fields as
             ' empty strings.
@@ -101,8 +101,8 @@ Partial Class OP_ConsolidateRefund
                             ' Total Refund shows the refund plus its refund tax. For example, 100
                             ' and 5 display as 105.00 with two decimals.
                             str.AppendLine("<td align='right'>" & FormatNumber(CDec(rowset.Rows(i)("RPN_REFUND")) + (CDec(rowset.Rows(i)("REFUNDTAX"))).ToString, Convert.ToInt32(dec)) & " </td>")
-                            ' In "View" mode no edit icon is rendered, so rows carry one cell
-                            ' fewer than the header.
+                            ' In "View" mode no edit icon is rendered, and the header has no
+                            ' action column.
                             If edit <> "View" Then
                                 str.AppendLine("<td class='TAC'><img id='editmast' src='../img/AddMaster.png' class='NewButton' style='padding:2px; text-align:right;' /></td>")
                             End If

@@ -76,7 +76,7 @@ Partial Class OP_ConsolidateRefund
                     If taxEnabled <> "N" Then
                         str.AppendLine("<th class='TAR'>Tax %</th><th class='TAR'>Tax-Cash</th><th class='TAR'>Tax-Credit</th>")
                     End If
-                    str.AppendLine("<th class='TAC'>Insured</th><th></th></tr></thead><tbody>")
+                    str.AppendLine("<th class='TAC'>Insured</th></tr></thead><tbody>")
                     Dim getOPBillList As DataTable
                     Dim x As Integer
                     getOPBillList = _OpCOnsolidateRefundBLL.LoadBillDetailRefund(rocslno, billslno)
@@ -138,6 +138,7 @@ Partial Class OP_ConsolidateRefund
             Dim cdto, cdto1, cdto3 As OPConsolidateRefundDto
             cdto3 = New OPConsolidateRefundDto
             cdto3.ROC_SLNO = paramData("rocslno").ToString
+            cdto3.ROC_CACR = _opConCalcelBll.LoadRefund(paramData("rocslno").ToString).Rows(0)("ROC_CACR").ToString
             Dim chk As String = _opConCalcelBll.BackDaysEditing(paramData("rocslno").ToString)
             If chk <> Nothing Then
                 StrResult.Add("success", False)

@@ -135,8 +135,8 @@ Public Class PageMethodTests
         Assert.Equal("RP0001", answer("billno"))
     End Sub
 
-    Private Shared Function Cancel(rocslno As String) As Dictionary(Of String, String)
-        Dim applog = String.Join(",", {"CR000001", Today, "CONSOLIDATED REFUND", "N", "M", "C", "P001", "ADMIN", "wrong bill", "D1", "ADMIN", "01", Today, "", "0"})
+    Private Shared Function Cancel(rocslno As String, Optional cucode As String = "", Optional credit As String = "0") As Dictionary(Of String, String)
+        Dim applog = String.Join(",", {"CR000001", Today, "CONSOLIDATED REFUND", "N", "M", "C", "P001", "ADMIN", "wrong bill", "D1", "ADMIN", "01", Today, cucode, credit})
         Return OP_ConsolidateRefund.DeleteRefundConsole(Params("rocslno", rocslno, "applog", applog))
     End Function
 
@@ -147,6 +147,16 @@ Public Class PageMethodTests
         Assert.Equal("C", Value("SELECT roc_cancel FROM consolidated_refund"))
         Assert.Equal("2", Value("SELECT count(*) FROM refund_line WHERE rfc_cancel = 'C'"))
         Assert.Equal("wrong bill|D1|ADMIN", Value("SELECT apc_reason || '|' || da_code || '|' || us_code FROM applog"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRefundConsole_CreditRefund_GivesTheCreditBack()
+        Dim fields = ConsRefMast("R", "OPC2").Split(","c)
+        fields(14) = "50"
+        Dim answer = OP_ConsolidateRefund.SaveRefundConsole(Params("consrefmast", String.Join(",", fields), "fromdate", Today, "ptno", "P001", "cucode", "CU1"))
+        Assert.Equal("450.000", Value("SELECT cln_used FROM credit_limit"))
+        Assert.Equal("True", Cancel(answer("rocslno"), "CU1", "50")("success"))
+        Assert.Equal("500.000", Value("SELECT cln_used FROM credit_limit"))
     End Sub
 
     <Fact>
