@@ -17,10 +17,10 @@ Partial Class OP_ConsolidateRefund
         Dim _HospitalBll As New HospitalBLL
         Dim _genFunc As New GenFunction
         Dim hdto As New HospitalDto
-        Dim c As New Criteria
+        Dim crit As New Criteria
         Dim precission As Decimal
         Try
-            hdto = _HospitalBll.Retrieve(c)(0)
+            hdto = _HospitalBll.Retrieve(crit)(0)
             precission = Convert.ToDecimal(hdto.HospitalDecimal)
             str.AppendLine("<table id='grdrefundbill' border='0' cellpadding='4' cellspacing='0' class='CommonTable dataTable' Style = 'margin-left: 0px; width:100%;' > ")
             str.AppendLine("<thead>")
@@ -35,30 +35,30 @@ Partial Class OP_ConsolidateRefund
                         str.AppendLine("<th class='TAR'>Tax %</th><th class='TAR'>Tax-Cash</th><th class='TAR'>Tax-Credit</th>")
                     End If
                     str.AppendLine("<th class='TAC'>Insured</th></tr></thead><tbody>")
-                    Dim getOPBillList As DataTable
+                    Dim refundRows As DataTable
                     Dim x As Integer
-                    getOPBillList = _OpCOnsolidateRefundBLL.LoadRecieptDetailRefund(rocslno, billslno)
-                    If getOPBillList.Rows.Count > 0 Then
-                        For x = 0 To getOPBillList.Rows.Count - 1
+                    refundRows = _OpCOnsolidateRefundBLL.LoadRecieptDetailRefund(rocslno, billslno)
+                    If refundRows.Rows.Count > 0 Then
+                        For x = 0 To refundRows.Rows.Count - 1
                             str.AppendLine("<tr> <td class='TAL'>" & (x + 1).ToString & "</td>")
-                            str.AppendLine("<td class='TAL'>" & getOPBillList.Rows(x).Item("RF_NO").ToString & "<input type='hidden' runat ='server' id='hdnrfslno' value ='" & getOPBillList.Rows(x).Item("RFC_SLNO").ToString & "'  /></td>")
-                            str.AppendLine("<td class='TAL'>" & _genFunc.GetDateString(CDate(getOPBillList.Rows(x).Item("RFD_DATE")), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
-                            str.AppendLine("<td class='TAL'>" & getOPBillList.Rows(x).Item("PDC_DESC").ToString & "</td>")
-                            str.AppendLine("<td class='TAL'>" & getOPBillList.Rows(x).Item("DOC_NAME").ToString & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_GROAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & getOPBillList.Rows(x).Item("RPN_DISPER").ToString & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_DISAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_NETAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_RTCOPAYMENT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_RTDEDUCT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAL'>" & refundRows.Rows(x).Item("RF_NO").ToString & "<input type='hidden' runat ='server' id='hdnrfslno' value ='" & refundRows.Rows(x).Item("RFC_SLNO").ToString & "'  /></td>")
+                            str.AppendLine("<td class='TAL'>" & _genFunc.GetDateString(CDate(refundRows.Rows(x).Item("RFD_DATE")), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
+                            str.AppendLine("<td class='TAL'>" & refundRows.Rows(x).Item("PDC_DESC").ToString & "</td>")
+                            str.AppendLine("<td class='TAL'>" & refundRows.Rows(x).Item("DOC_NAME").ToString & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_GROAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & refundRows.Rows(x).Item("RPN_DISPER").ToString & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_DISAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_NETAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_RTCOPAYMENT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_RTDEDUCT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
 
                             If taxEnabled <> "N" Then
-                                str.AppendLine(" <td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Taxper").ToString, 2, TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                                str.AppendLine(" <td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Tottaxch").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                                str.AppendLine(" <td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Tottaxcr").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine(" <td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Taxper").ToString, 2, TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine(" <td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Tottaxch").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine(" <td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Tottaxcr").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
                             End If
 
-                            If getOPBillList.Rows(x).Item("RPC_SCHEME").ToString = "Y" Then
+                            If refundRows.Rows(x).Item("RPC_SCHEME").ToString = "Y" Then
                                 str.AppendLine(" <td class='TAC'>  <img src='../Img/umbrella.png'></img></td> </tr>")
                             Else
                                 str.AppendLine(" <td class='TAC'></td> </tr>")
@@ -77,31 +77,31 @@ Partial Class OP_ConsolidateRefund
                         str.AppendLine("<th class='TAR'>Tax %</th><th class='TAR'>Tax-Cash</th><th class='TAR'>Tax-Credit</th>")
                     End If
                     str.AppendLine("<th class='TAC'>Insured</th></tr></thead><tbody>")
-                    Dim getOPBillList As DataTable
+                    Dim refundRows As DataTable
                     Dim x As Integer
-                    getOPBillList = _OpCOnsolidateRefundBLL.LoadBillDetailRefund(rocslno, billslno)
-                    If getOPBillList.Rows.Count > 0 Then
-                        For x = 0 To getOPBillList.Rows.Count - 1
+                    refundRows = _OpCOnsolidateRefundBLL.LoadBillDetailRefund(rocslno, billslno)
+                    If refundRows.Rows.Count > 0 Then
+                        For x = 0 To refundRows.Rows.Count - 1
                             str.AppendLine("<tr> <td class='TAL'>" & (x + 1).ToString & "</td>")
-                            str.AppendLine("<td class='TAL'>" & getOPBillList.Rows(x).Item("RF_NO").ToString & "<input type='hidden' runat ='server' id='hdnrfslno' value ='" & getOPBillList.Rows(x).Item("RFC_SLNO").ToString & "'  /></td>")
-                            str.AppendLine("<td class='TAL'>" & _genFunc.GetDateString(CDate(getOPBillList.Rows(x).Item("RFD_DATE")), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
-                            str.AppendLine("<td class='TAL'>" & getOPBillList.Rows(x).Item("PDC_DESC").ToString & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("rfn_qty").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("PDN_RATE").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & getOPBillList.Rows(x).Item("BMN_DISPER").ToString & "</td>")
+                            str.AppendLine("<td class='TAL'>" & refundRows.Rows(x).Item("RF_NO").ToString & "<input type='hidden' runat ='server' id='hdnrfslno' value ='" & refundRows.Rows(x).Item("RFC_SLNO").ToString & "'  /></td>")
+                            str.AppendLine("<td class='TAL'>" & _genFunc.GetDateString(CDate(refundRows.Rows(x).Item("RFD_DATE")), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
+                            str.AppendLine("<td class='TAL'>" & refundRows.Rows(x).Item("PDC_DESC").ToString & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("rfn_qty").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("PDN_RATE").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & refundRows.Rows(x).Item("BMN_DISPER").ToString & "</td>")
 
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("rfN_DISAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("rfN_DISAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
                             str.AppendLine("<td class='TAR'>" & _
-                                    FormatNumber(getOPBillList.Rows(x).Item("rfN_NETAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_RTCOPAYMENT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                            str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("RPN_RTDEDUCT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                    FormatNumber(refundRows.Rows(x).Item("rfN_NETAMT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_RTCOPAYMENT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                            str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("RPN_RTDEDUCT").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
                             If taxEnabled <> "N" Then
-                                str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Taxper").ToString, 2, TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                                str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Tottaxch").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
-                                str.AppendLine("<td class='TAR'>" & FormatNumber(getOPBillList.Rows(x).Item("Rfn_Tottaxcr").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Taxper").ToString, 2, TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Tottaxch").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
+                                str.AppendLine("<td class='TAR'>" & FormatNumber(refundRows.Rows(x).Item("Rfn_Tottaxcr").ToString, Convert.ToInt32(precission), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</td>")
                             End If
 
-                            If getOPBillList.Rows(x).Item("RPC_SCHEME").ToString = "Y" Then
+                            If refundRows.Rows(x).Item("RPC_SCHEME").ToString = "Y" Then
                                 str.AppendLine(" <td class='TAC'>  <img src='../Img/umbrella.png'></img></td> </tr>")
                             Else
                                 str.AppendLine(" <td class='TAC'></td> </tr>")
@@ -121,8 +121,8 @@ Partial Class OP_ConsolidateRefund
     <WebMethod()>
     Public Shared Function DeleteRefundConsole(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
 
-        Dim StrResult As New Dictionary(Of String, String)
-        Dim _opConCalcelBll As New OPConsolidateRefundBLL
+        Dim results As New Dictionary(Of String, String)
+        Dim _opConCancelBll As New OPConsolidateRefundBLL
         Dim _genFun As New GenFunction
         Dim billDate As Date
         Dim CancelDate As Date
@@ -134,100 +134,100 @@ Partial Class OP_ConsolidateRefund
         Dim ds As DataTable
         Dim closedate As String = "0"
         Try
-            Dim daystr() As String = paramData("applog").ToString.Split((","))
-            Dim cdto, cdto1, cdto3 As OPConsolidateRefundDto
-            cdto3 = New OPConsolidateRefundDto
-            cdto3.ROC_SLNO = paramData("rocslno").ToString
-            cdto3.ROC_CACR = _opConCalcelBll.LoadRefund(paramData("rocslno").ToString).Rows(0)("ROC_CACR").ToString
-            Dim chk As String = _opConCalcelBll.BackDaysEditing(paramData("rocslno").ToString)
+            Dim applogFields() As String = paramData("applog").ToString.Split((","))
+            Dim receiptMastDto, creditLimitDto, cancelDto As OPConsolidateRefundDto
+            cancelDto = New OPConsolidateRefundDto
+            cancelDto.ROC_SLNO = paramData("rocslno").ToString
+            cancelDto.ROC_CACR = _opConCancelBll.LoadRefund(paramData("rocslno").ToString).Rows(0)("ROC_CACR").ToString
+            Dim chk As String = _opConCancelBll.BackDaysEditing(paramData("rocslno").ToString)
             If chk <> Nothing Then
-                StrResult.Add("success", False)
-                StrResult.Add("Msg", chk)
-                Return StrResult
+                results.Add("success", False)
+                results.Add("Msg", chk)
+                Return results
             Else
-                closedate = _opConCalcelBll.GetOPdaycloseOPBillRefund(paramData("rocslno").ToString, HttpContext.Current.Session.Item("OpCounter"))
+                closedate = _opConCancelBll.GetOPdaycloseOPBillRefund(paramData("rocslno").ToString, HttpContext.Current.Session.Item("OpCounter"))
                 If Convert.ToInt32(closedate) > 0 Then
-                    StrResult.Add("success", False)
-                    StrResult.Add("Msg", "Cannot cancel this bill. User wise cash close/Day close had done")
-                    Return StrResult
+                    results.Add("success", False)
+                    results.Add("Msg", "Cannot cancel this bill. User wise cash close/Day close had done")
+                    Return results
                 End If
 
             End If
 
-            cdto3.ROC_CANCEL = "C"
-            cdto3.DetailsType = "Deleted"
-            DetailsList.Add(cdto3)
-            If cdto3.ROC_CACR = "R" Then
-                cdto1 = New OPConsolidateRefundDto
-                cdto1.DetailsType = "UpdateCreditLimit"
-                cdto1.CREDIT_GIVEN = daystr(14)
-                Dim strbill As String = daystr(12).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
-                _genFun.ConvertToDate(strbill, CancelDate, "dd/MM/yyyy hh:mm:ss tt")
-                cdto1.FROM_DATE = CancelDate
-                cdto1.PT_NO = daystr(6)
-                cdto1.CU_CODE = daystr(13)
-                cdto1.MH_CODE = daystr(11)
-                DetailsList.Add(cdto1)
+            cancelDto.ROC_CANCEL = "C"
+            cancelDto.DetailsType = "Deleted"
+            DetailsList.Add(cancelDto)
+            If cancelDto.ROC_CACR = "R" Then
+                creditLimitDto = New OPConsolidateRefundDto
+                creditLimitDto.DetailsType = "UpdateCreditLimit"
+                creditLimitDto.CREDIT_GIVEN = applogFields(14)
+                Dim creditDateStr As String = applogFields(12).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
+                _genFun.ConvertToDate(creditDateStr, CancelDate, "dd/MM/yyyy hh:mm:ss tt")
+                creditLimitDto.FROM_DATE = CancelDate
+                creditLimitDto.PT_NO = applogFields(6)
+                creditLimitDto.CU_CODE = applogFields(13)
+                creditLimitDto.MH_CODE = applogFields(11)
+                DetailsList.Add(creditLimitDto)
             End If
 
             _applog.APC_MODULE = "OP"
-            _applog.APC_DOCNO = daystr(0)
-            Dim billdatestr As String = daystr(1).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
+            _applog.APC_DOCNO = applogFields(0)
+            Dim billdatestr As String = applogFields(1).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
             _genFun.ConvertToDate(billdatestr, billDate, "dd/MM/yyyy hh:mm:ss tt")
 
             _applog.APD_DOCDATE = billDate
-            _applog.APC_TYPE = daystr(2)
-            _applog.APC_BEFORE = daystr(3)
+            _applog.APC_TYPE = applogFields(2)
+            _applog.APC_BEFORE = applogFields(3)
             _applog.APC_ACTION = "M"
-            _applog.APC_AFTER = daystr(5)
-            _applog.PT_NO = daystr(6)
+            _applog.APC_AFTER = applogFields(5)
+            _applog.PT_NO = applogFields(6)
             _applog.US_CODE = HttpContext.Current.Session.Item("UserCode").ToString
-            _applog.APC_REASON = daystr(8).Replace("$*$", ",")
-            _applog.DA_CODE = daystr(9)
+            _applog.APC_REASON = applogFields(8).Replace("$*$", ",")
+            _applog.DA_CODE = applogFields(9)
             _applog.CREATED_US_CODE = HttpContext.Current.Session.Item("UserCode").ToString
             _applog.apc_mhcode = HttpContext.Current.Session.Item("HoCode").ToString
             _applog.APC_MACHINE = _genFun.GetClientIPAddress()
             _applog.APC_OSUSER = Environment.UserName()
             _applog.APC_MODULEFROM = "Outpatient " & AssemblyInfo.GetVersionNumber
 
-            cdto = New OPConsolidateRefundDto
-            cdto.DetailsType = "UpdateRefundRecieptMast"
-            cdto.ROC_SLNO = paramData("rocslno").ToString
-            cdto.RFC_CANCEL = "C"
-            DetailsList.Add(cdto)
+            receiptMastDto = New OPConsolidateRefundDto
+            receiptMastDto.DetailsType = "UpdateRefundRecieptMast"
+            receiptMastDto.ROC_SLNO = paramData("rocslno").ToString
+            receiptMastDto.RFC_CANCEL = "C"
+            DetailsList.Add(receiptMastDto)
 
-            ds = _opConCalcelBll.LoadRecieptRfslno(paramData("rocslno").ToString)
+            ds = _opConCancelBll.LoadRecieptRfslno(paramData("rocslno").ToString)
             If ds.Rows.Count > 0 Then
                 For counter = 0 To ds.Rows.Count - 1
-                    Dim cdto2 As New OPConsolidateRefundDto
-                    cdto2.DetailsType = "UpdateRefundRecieptDetail"
-                    cdto2.RFC_SLNO = ds.Rows(counter).Item("RFC_SLNO").ToString
-                    cdto2.RFC_CANCEL = "C"
-                    DetailsList.Add(cdto2)
+                    Dim detailDto As New OPConsolidateRefundDto
+                    detailDto.DetailsType = "UpdateRefundRecieptDetail"
+                    detailDto.RFC_SLNO = ds.Rows(counter).Item("RFC_SLNO").ToString
+                    detailDto.RFC_CANCEL = "C"
+                    DetailsList.Add(detailDto)
                 Next
             End If
-            Dim cdto4 As New OPConsolidateRefundDto
-            cdto4.DetailsType = "UpdateRefundBillMast"
-            cdto4.ROC_SLNO = paramData("rocslno").ToString
-            cdto4.RFC_CANCEL = "C"
-            DetailsList.Add(cdto4)
+            Dim billMastDto As New OPConsolidateRefundDto
+            billMastDto.DetailsType = "UpdateRefundBillMast"
+            billMastDto.ROC_SLNO = paramData("rocslno").ToString
+            billMastDto.RFC_CANCEL = "C"
+            DetailsList.Add(billMastDto)
 
 
-            ds = _opConCalcelBll.LoadBillRfslno(paramData("rocslno").ToString)
+            ds = _opConCancelBll.LoadBillRfslno(paramData("rocslno").ToString)
             If ds.Rows.Count > 0 Then
                 For counter = 0 To ds.Rows.Count - 1
-                    Dim cdto2 As New OPConsolidateRefundDto
-                    cdto2.DetailsType = "UpdateRefundBillDetail"
-                    cdto2.RFC_SLNO = ds.Rows(counter).Item("RFC_SLNO").ToString
-                    cdto2.RFC_CANCEL = "C"
-                    DetailsList.Add(cdto2)
+                    Dim detailDto As New OPConsolidateRefundDto
+                    detailDto.DetailsType = "UpdateRefundBillDetail"
+                    detailDto.RFC_SLNO = ds.Rows(counter).Item("RFC_SLNO").ToString
+                    detailDto.RFC_CANCEL = "C"
+                    DetailsList.Add(detailDto)
                 Next
             End If
 
-            success = _opConCalcelBll.SaveOPBillRefund(DetailsList, _applog, "D")
+            success = _opConCancelBll.SaveOPBillRefund(DetailsList, _applog, "D")
 
-            StrResult.Add("success", success)
-            Return StrResult
+            results.Add("success", success)
+            Return results
 
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -242,7 +242,7 @@ Partial Class OP_ConsolidateRefund
 
 
         Dim results As New Dictionary(Of String, String)
-        Dim _OpAdvanceBLL As New OPConsolidateRefundBLL
+        Dim _OpConsolidateRefundBLL As New OPConsolidateRefundBLL
         Dim _genFun As New GenFunction
         Try
 
@@ -253,7 +253,7 @@ Partial Class OP_ConsolidateRefund
             dto.trc_EDUSCODE = HttpContext.Current.Session.Item("UserCode")
             dto.trn_cur_user = _genFun.GetClientIPAddress()
 
-            Dim status As Boolean = _OpAdvanceBLL.SaveTransBlock(dto, "D")
+            Dim status As Boolean = _OpConsolidateRefundBLL.SaveTransBlock(dto, "D")
 
             If status = True Then
                 results.Add("success", "1")
@@ -274,34 +274,34 @@ Partial Class OP_ConsolidateRefund
     Public Shared Function CancelSavedBill(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
 
         Dim results As New Dictionary(Of String, String)
-        Dim _OpAdvanceBLL As New OPConsolidateRefundBLL
+        Dim _OpConsolidateRefundBLL As New OPConsolidateRefundBLL
         Dim _genFun As New GenFunction
 
         Dim DetailsList As New List(Of OPConsolidateRefundDto)
 
 
         Try
-            Dim OpCancelBillSlnos As String() = paramData("labslno").ToString().Split(",")
-            Dim OpCancelBillSlnos1 As String() = paramData("opslno").ToString().Split(",")
-            Dim tokencounter As Boolean = False
-            For Each OpLabSlno As String In OpCancelBillSlnos
+            Dim LabCancelSlnos As String() = paramData("labslno").ToString().Split(",")
+            Dim OpCancelSlnos As String() = paramData("opslno").ToString().Split(",")
+            Dim cancelled As Boolean = False
+            For Each OpLabSlno As String In LabCancelSlnos
                 Dim OPdto As New OPConsolidateRefundDto
                 OPdto.RFC_SLNO = OpLabSlno
                 OPdto.billtype = "BL"
                 DetailsList.Add(OPdto)
 
             Next
-            For Each OpSlno As String In OpCancelBillSlnos1
+            For Each OpSlno As String In OpCancelSlnos
                 Dim OPdto As New OPConsolidateRefundDto
                 OPdto.RFC_SLNO = OpSlno
                 OPdto.billtype = "RP"
                 DetailsList.Add(OPdto)
             Next
 
-            tokencounter = _OpAdvanceBLL.CancelPartialBill(DetailsList)
+            cancelled = _OpConsolidateRefundBLL.CancelPartialBill(DetailsList)
 
-            If tokencounter = True Then
-                results.Add("success", tokencounter.ToString)
+            If cancelled = True Then
+                results.Add("success", cancelled.ToString)
             Else
                 results.Add("success", "false")
             End If
@@ -347,7 +347,7 @@ Partial Class OP_ConsolidateRefund
 
     <WebMethod()>
     Public Shared Function GetSwipeMachine(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
-        Dim StrResult As New Dictionary(Of String, String)
+        Dim results As New Dictionary(Of String, String)
         Dim _OpAdvancebll As New OPAdvanceBLL
         Dim _genFun As New GenFunction
         Dim Swipecode As String = ""
@@ -355,8 +355,8 @@ Partial Class OP_ConsolidateRefund
             Dim SwCode As String = paramData("SwCode")
 
             Swipecode = _OpAdvancebll.GetDefaultSwipemachine(SwCode)
-            StrResult.Add("Bkc_Code", Swipecode)
-            Return StrResult
+            results.Add("Bkc_Code", Swipecode)
+            Return results
 
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")

@@ -136,7 +136,7 @@ Partial Public Class OP_ConsolidateRefund
     <WebMethod()>
     Public Shared Function GetFilterDetails(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
         Dim BLLIPConsolidate As New OPConsolidateRefundBLL
-        Dim listConsolidate, listW As New ArrayList
+        Dim listConsolidate, listDetail As New ArrayList
         Dim listConsoleBill As ArrayList
         Dim sbfh As New System.Text.StringBuilder
         Dim dtoHospital As New HospitalDto
@@ -157,11 +157,11 @@ Partial Public Class OP_ConsolidateRefund
             dictConsolidateRefund.Add("billtype", listConsolidate.Item(2).ToString())
             ' Item(2) of the master-bill list is both returned as billtype and passed here,
             ' together with Item(3).
-            listW = GetRefundDetailBill(paramData("vscslno"), listConsolidate.Item(3).ToString(), paramData("opcslno"), listConsolidate.Item(2).ToString(), paramData("taxEnabled"))
-            dictConsolidateRefund.Add("billdtl", listW.Item(0).ToString())
+            listDetail = GetRefundDetailBill(paramData("vscslno"), listConsolidate.Item(3).ToString(), paramData("opcslno"), listConsolidate.Item(2).ToString(), paramData("taxEnabled"))
+            dictConsolidateRefund.Add("billdtl", listDetail.Item(0).ToString())
             ' This must run after GetRefundDetailBill, because that call's Item(1) is passed in
             ' here. Of the returned list, only items 0 to 5, 15 and 16 are sent to the client.
-            listConsoleBill = GetConsoleBillLoad(paramData("opcslno"), paramData("opcacr"), listW.Item(1).ToString(), "", "")
+            listConsoleBill = GetConsoleBillLoad(paramData("opcslno"), paramData("opcacr"), listDetail.Item(1).ToString(), "", "")
             dictConsolidateRefund.Add("ConsoleBill", CType(listConsoleBill.Item(0), String))
             dictConsolidateRefund.Add("gross", CType(listConsoleBill.Item(1), String))
             dictConsolidateRefund.Add("disamt", CType(listConsoleBill.Item(2), String))

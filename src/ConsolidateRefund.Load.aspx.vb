@@ -99,7 +99,7 @@ Partial Class OP_ConsolidateRefund
         Dim consolrfbll As New OPConsolidateRefundBLL
         Dim OPBLL As New OPAdvanceBLL
         Dim _gendt As New DataTable
-        Dim st As New StringBuilder
+        Dim sbPartialSave As New StringBuilder
         Dim gridtext As New StringBuilder
         Dim blist As New List(Of OPBillDto)
         Dim blistnew As New List(Of OPBillDto)
@@ -145,19 +145,19 @@ Partial Class OP_ConsolidateRefund
                 dtcansub = consolrfbll.GetCancelbilldetl(_gendt.Rows(0).Item("op_vistno").ToString())
                 If dtcansub.Rows.Count > 0 Then
                     icount = dtcansub.Rows.Count
-                    st.AppendLine("<table id='grdcancelled' runat='server' border='0' cellpadding='4' cellspacing='0' class='CommonTable dataTable' Style = 'margin-left: 0px; width:100%;' > ")
-                    st.AppendLine("<thead>")
-                    st.AppendLine("<tr role='row'><th class='TAL'>Sl#</th><th class='TAL'> Refund #</th><th class='TAL'> Refund Date</th>")
-                    st.AppendLine("<th class='TAR'>Gross Amt</th><th class='TAR'>Discount</th><th class='TAR'>Net Amt</th><th class='TAR'>Patient Refundable</th>")
-                    st.AppendLine("<th class='TAR'>Credit</th></tr></thead><tbody>")
+                    sbPartialSave.AppendLine("<table id='grdcancelled' runat='server' border='0' cellpadding='4' cellspacing='0' class='CommonTable dataTable' Style = 'margin-left: 0px; width:100%;' > ")
+                    sbPartialSave.AppendLine("<thead>")
+                    sbPartialSave.AppendLine("<tr role='row'><th class='TAL'>Sl#</th><th class='TAL'> Refund #</th><th class='TAL'> Refund Date</th>")
+                    sbPartialSave.AppendLine("<th class='TAR'>Gross Amt</th><th class='TAR'>Discount</th><th class='TAR'>Net Amt</th><th class='TAR'>Patient Refundable</th>")
+                    sbPartialSave.AppendLine("<th class='TAR'>Credit</th></tr></thead><tbody>")
                     For valiter As Integer = 0 To dtcansub.Rows.Count - 1
-                        st.AppendLine("<tr> <td class='TAL'>" + (valiter + 1).ToString() + "</td><td class='TAL'>" + dtcansub.Rows(valiter).Item("RF_NO").ToString + "<input type='hidden' runat ='server' id='hdnrfslno' value ='" + dtcansub.Rows(valiter).Item("RFC_SLNO").ToString + "'  /></td>")
-                        st.AppendLine("<td class='TAL'>" + CDate(dtcansub.Rows(valiter).Item("RFD_DATE").ToString()).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) + "<input type='hidden' runat ='server' id='hdnmodule' value ='" + dtcansub.Rows(valiter).Item("billmode").ToString + "'  /></td>")
-                        st.AppendLine(" <td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_GROAMT").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_DISAMT").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_NETAMT").ToString + "</td>")
-                        st.AppendLine(" <td class='TAR'>" + dtcansub.Rows(valiter).Item("RPN_RTPTPAYABLE").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("BMN_RTCREDIT").ToString + "</td>")
+                        sbPartialSave.AppendLine("<tr> <td class='TAL'>" + (valiter + 1).ToString() + "</td><td class='TAL'>" + dtcansub.Rows(valiter).Item("RF_NO").ToString + "<input type='hidden' runat ='server' id='hdnrfslno' value ='" + dtcansub.Rows(valiter).Item("RFC_SLNO").ToString + "'  /></td>")
+                        sbPartialSave.AppendLine("<td class='TAL'>" + CDate(dtcansub.Rows(valiter).Item("RFD_DATE").ToString()).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) + "<input type='hidden' runat ='server' id='hdnmodule' value ='" + dtcansub.Rows(valiter).Item("billmode").ToString + "'  /></td>")
+                        sbPartialSave.AppendLine(" <td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_GROAMT").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_DISAMT").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("RFN_NETAMT").ToString + "</td>")
+                        sbPartialSave.AppendLine(" <td class='TAR'>" + dtcansub.Rows(valiter).Item("RPN_RTPTPAYABLE").ToString + "</td><td class='TAR'>" + dtcansub.Rows(valiter).Item("BMN_RTCREDIT").ToString + "</td>")
                     Next
                 End If
-                st.AppendLine("</tbody></table>")
+                sbPartialSave.AppendLine("</tbody></table>")
                 '---Transaction Block----
 
                 Dim trn As New OPConsolidateRefundDto
@@ -169,14 +169,14 @@ Partial Class OP_ConsolidateRefund
                 trn.trc_EDUSCODE = System.Web.HttpContext.Current.Session("UserCode")
                 trn.trn_cur_user = _genFun.GetClientIPAddress()
                 consolrfbll.SaveTransBlock(trn, "D")
-                Dim strdtCount As DataTable = consolrfbll.GetBlockCount(trn)
-                If strdtCount.Rows.Count > 0 Then
-                    If strdtCount.Rows(0).Item("counts").ToString = "0" Then
+                Dim dtBlockCount As DataTable = consolrfbll.GetBlockCount(trn)
+                If dtBlockCount.Rows.Count > 0 Then
+                    If dtBlockCount.Rows(0).Item("counts").ToString = "0" Then
                         consolrfbll.SaveTransBlock(trn, "S")
                     Else
-                        DictRet.Add("blockmachiene", strdtCount.Rows(0).Item("trc_MACHINE").ToString())
-                        DictRet.Add("blockuser", strdtCount.Rows(0).Item("trc_OSUSER").ToString())
-                        DictRet.Add("blockusername", strdtCount.Rows(0).Item("USC_NAME").ToString())
+                        DictRet.Add("blockmachiene", dtBlockCount.Rows(0).Item("trc_MACHINE").ToString())
+                        DictRet.Add("blockuser", dtBlockCount.Rows(0).Item("trc_OSUSER").ToString())
+                        DictRet.Add("blockusername", dtBlockCount.Rows(0).Item("USC_NAME").ToString())
                         DictRet.Add("transblock", "1")
                     End If
                 Else
@@ -210,7 +210,7 @@ Partial Class OP_ConsolidateRefund
                 DictRet.Add("copay", ArrBill(4))
                 DictRet.Add("deduct", ArrBill(5))
 
-                DictRet.Add("partialsave", st.ToString)
+                DictRet.Add("partialsave", sbPartialSave.ToString)
 
                 DictRet.Add("cancelledcount", icount.ToString())
                 DictRet.Add("NonInsuredAmt", ArrBill(15))

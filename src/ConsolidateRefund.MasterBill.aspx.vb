@@ -24,7 +24,7 @@ Partial Class OP_ConsolidateRefund
         Dim billname As String = ""
         Dim billnumber As String = ""
         Dim billslno As String = ""
-        Dim hcat As New HospitalDto
+        Dim hospDto As New HospitalDto
         Dim hbll As New HospitalBLL
         Dim crit As New Criteria
         Dim funcs As New GenFunction
@@ -32,10 +32,10 @@ Partial Class OP_ConsolidateRefund
         Try
             ' Uses the first hospital record. If none comes back, indexing throws and the method
             ' returns Nothing.
-            hcat = hbll.Retrieve(crit)(0)
+            hospDto = hbll.Retrieve(crit)(0)
             ' The hospital's decimal setting becomes the digits-after-point for every amount. For
             ' example, 2 formats 1234.5 as "1,234.50" under a culture that groups with commas.
-            dec = Convert.ToDecimal(hcat.HospitalDecimal)
+            dec = Convert.ToDecimal(hospDto.HospitalDecimal)
 
             str.AppendLine("<table id='grdbillmast' runat='server' border='0' cellpadding='4' cellspacing='0' class='CommonTable dataTable' Style = 'margin-left: 0px; width:100%;' > ")
             str.AppendLine("<thead>")

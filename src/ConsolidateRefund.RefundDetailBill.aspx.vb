@@ -14,8 +14,8 @@ Partial Class OP_ConsolidateRefund
     Public Shared Function GetRefundDetailBill(ByVal vscslno As String, ByVal billno As String, ByVal opcslno As String, ByVal type As String, Optional ByVal taxEnabled As String = "N") As ArrayList
         Dim lvList As New ArrayList
         Dim ds As DataTable
-        Dim ds1 As DataTable
-        Dim da As New OPConsolidateRefundBLL
+        Dim dtDetail As DataTable
+        Dim consolidateBll As New OPConsolidateRefundBLL
         Dim sbdoc As New StringBuilder
         Dim i As Integer, lsrfslno As String = "''", lsrlslno As String = "''"
         Dim decimald As Decimal
@@ -30,7 +30,7 @@ Partial Class OP_ConsolidateRefund
         Try
             objHospitalDto = objHospitalBLL.Retrieve(objCriteria)(0)
             decimald = objHospitalDto.HospitalDecimal
-            ds = da.GetRefundDetails(vscslno)
+            ds = consolidateBll.GetRefundDetails(vscslno)
             If ds.Rows.Count > 0 Then
                 For i = 0 To ds.Rows.Count - 1
                     Dim billmode As String = ds.Rows(i)("billmode").ToString()
@@ -66,27 +66,27 @@ Partial Class OP_ConsolidateRefund
                     End If
                     sbdoc.AppendLine("<th class='TAC'>Insured</th>")
                     sbdoc.AppendLine("</tr></thead><tbody>")
-                    ds1 = da.GetRefundreceiptDetail(lsrfslno.ToString, billno, opcslno)
-                    If ds1.Rows.Count > 0 Then
-                        For j As Integer = 0 To ds1.Rows.Count - 1
+                    dtDetail = consolidateBll.GetRefundreceiptDetail(lsrfslno.ToString, billno, opcslno)
+                    If dtDetail.Rows.Count > 0 Then
+                        For j As Integer = 0 To dtDetail.Rows.Count - 1
                             sbdoc.AppendLine("<tr> <td class='TAL'>" & (j + 1).ToString & "</td>")
-                            sbdoc.AppendLine("<td class='TAL'>" & ds1.Rows(j)("RF_NO").ToString())
-                            sbdoc.AppendLine("<input type='hidden' runat ='server' id='hdnrfslno' value ='" & ds1.Rows(j)("RFC_SLNO").ToString & "' /></td>")
-                            sbdoc.AppendLine("<td class='TAL'>" & objGenFunc.GetDateString(ds1.Rows(j)("RFD_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
-                            sbdoc.AppendLine("<td class='TAL' style='width:30%;white-space:normal'><div style='text-overflow: ellipsis; overflow: hidden; float: left'>" & ds1.Rows(j)("PDC_DESC").ToString & "</div></td>")
-                            sbdoc.AppendLine("<td class='TAL'>" & ds1.Rows(j)("DOC_NAME").ToString & "</td>")
-                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_GROAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_DISPER").ToString(), 2, , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_DISAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_NETAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_RTCOPAYMENT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("RPN_RTDEDUCT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAL'>" & dtDetail.Rows(j)("RF_NO").ToString())
+                            sbdoc.AppendLine("<input type='hidden' runat ='server' id='hdnrfslno' value ='" & dtDetail.Rows(j)("RFC_SLNO").ToString & "' /></td>")
+                            sbdoc.AppendLine("<td class='TAL'>" & objGenFunc.GetDateString(dtDetail.Rows(j)("RFD_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
+                            sbdoc.AppendLine("<td class='TAL' style='width:30%;white-space:normal'><div style='text-overflow: ellipsis; overflow: hidden; float: left'>" & dtDetail.Rows(j)("PDC_DESC").ToString & "</div></td>")
+                            sbdoc.AppendLine("<td class='TAL'>" & dtDetail.Rows(j)("DOC_NAME").ToString & "</td>")
+                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_GROAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_DISPER").ToString(), 2, , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_DISAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_NETAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_RTCOPAYMENT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("RPN_RTDEDUCT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
                             If (taxEnabled <> "N") Then
-                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("Rfn_Taxper").ToString(), 2, , , TriState.False) & "</td>")
-                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("Rfn_Tottaxch").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(ds1.Rows(j)("Rfn_Tottaxcr").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("Rfn_Taxper").ToString(), 2, , , TriState.False) & "</td>")
+                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("Rfn_Tottaxch").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                                sbdoc.AppendLine(" <td class='TAR'>" & FormatNumber(dtDetail.Rows(j)("Rfn_Tottaxcr").ToString(), CInt(decimald), , , TriState.False) & "</td>")
                             End If
-                            If ds1.Rows(j)("RPC_SCHEME").ToString = "Y" Then
+                            If dtDetail.Rows(j)("RPC_SCHEME").ToString = "Y" Then
                                 sbdoc.AppendLine(" <td class='TAC'>  <img src='../Img/umbrella.png'></img></td> </tr>")
                             Else
                                 sbdoc.AppendLine(" <td class='TAC'></td> </tr>")
@@ -103,26 +103,26 @@ Partial Class OP_ConsolidateRefund
                         sbdoc.AppendLine("<th class='TAR'>Tax %</th><th class='TAR'>Tax-Cash</th><th class='TAR'>Tax-Credit</th>")
                     End If
                     sbdoc.AppendLine("<th class='TAC'>Insured</th></tr></thead><tbody>")
-                    ds1 = da.GetRefundBillDetail(lsrlslno.ToString, billno, opcslno)
-                    If ds1.Rows.Count > 0 Then
-                        For k As Integer = 0 To ds1.Rows.Count - 1
-                            sbdoc.AppendLine("<tr> <td class='TAL'>" & (k + 1).ToString & "</td><td class='TAL'>" & ds1.Rows(k)("RF_NO").ToString)
-                            sbdoc.AppendLine("<input type='hidden' runat ='server' id='hdnrfslno' value ='" + ds1.Rows(k)("RFC_SLNO").ToString + "'  /></td>")
-                            sbdoc.AppendLine("<td class='TAL'>" & objGenFunc.GetDateString(ds1.Rows(k)("RFD_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
-                            sbdoc.AppendLine("<td class='TAL' style='width:30%;white-space:normal'><div style='text-overflow: ellipsis; overflow: hidden; float: left'>" & ds1.Rows(k)("PDC_DESC").ToString & "</div></td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & ds1.Rows(k)("rfn_qty").ToString & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("PDN_RATE").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("BMN_DISPER").ToString(), 2) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("rfN_DISAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("rfN_NETAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("RPN_RTCOPAYMENT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("RPN_RTDEDUCT").ToString, CInt(decimald), , , TriState.False) & "</td>")
+                    dtDetail = consolidateBll.GetRefundBillDetail(lsrlslno.ToString, billno, opcslno)
+                    If dtDetail.Rows.Count > 0 Then
+                        For k As Integer = 0 To dtDetail.Rows.Count - 1
+                            sbdoc.AppendLine("<tr> <td class='TAL'>" & (k + 1).ToString & "</td><td class='TAL'>" & dtDetail.Rows(k)("RF_NO").ToString)
+                            sbdoc.AppendLine("<input type='hidden' runat ='server' id='hdnrfslno' value ='" + dtDetail.Rows(k)("RFC_SLNO").ToString + "'  /></td>")
+                            sbdoc.AppendLine("<td class='TAL'>" & objGenFunc.GetDateString(dtDetail.Rows(k)("RFD_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td>")
+                            sbdoc.AppendLine("<td class='TAL' style='width:30%;white-space:normal'><div style='text-overflow: ellipsis; overflow: hidden; float: left'>" & dtDetail.Rows(k)("PDC_DESC").ToString & "</div></td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & dtDetail.Rows(k)("rfn_qty").ToString & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("PDN_RATE").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("BMN_DISPER").ToString(), 2) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("rfN_DISAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("rfN_NETAMT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("RPN_RTCOPAYMENT").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                            sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("RPN_RTDEDUCT").ToString, CInt(decimald), , , TriState.False) & "</td>")
                             If (taxEnabled <> "N") Then
-                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("Rfn_Taxper").ToString(), 2, , , TriState.False) & "</td>")
-                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("Rfn_Tottaxch").ToString(), CInt(decimald), , , TriState.False) & "</td>")
-                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(ds1.Rows(k)("Rfn_Tottaxcr").ToString, CInt(decimald), , , TriState.False) & "</td>")
+                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("Rfn_Taxper").ToString(), 2, , , TriState.False) & "</td>")
+                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("Rfn_Tottaxch").ToString(), CInt(decimald), , , TriState.False) & "</td>")
+                                sbdoc.AppendLine("<td class='TAR'>" & FormatNumber(dtDetail.Rows(k)("Rfn_Tottaxcr").ToString, CInt(decimald), , , TriState.False) & "</td>")
                             End If
-                            If ds1.Rows(k)("RPC_SCHEME").ToString = "Y" Then
+                            If dtDetail.Rows(k)("RPC_SCHEME").ToString = "Y" Then
                                 sbdoc.AppendLine(" <td class='TAC'>  <img src='../Img/umbrella.png'></img></td> </tr>")
                             Else
                                 sbdoc.AppendLine(" <td class='TAC'></td> </tr>")

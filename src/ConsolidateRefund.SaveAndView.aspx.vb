@@ -13,22 +13,22 @@ Partial Public Class OP_ConsolidateRefund
         Dim dictData As New Dictionary(Of String, String)
         Dim validationData As Dictionary(Of String, String)
         Dim bc As New OPConsolidateRefundBLL
-        Dim obj As New BillRefundBLL
+        Dim billRefundBll As New BillRefundBLL
         Dim dtItem As New DataTable
-        Dim bf As New GenFunction
-        Dim wsum As Decimal = 0
+        Dim genFun As New GenFunction
+        Dim refundSum As Decimal = 0
         Dim a As Integer
         Try
             If paramData("masttype") = "OP" Then
-                dtItem = obj.GetItemDetails(paramData("rpcslno"), paramData("opcslno"), "", "")
+                dtItem = billRefundBll.GetItemDetails(paramData("rpcslno"), paramData("opcslno"), "", "")
                 dictData.Add("refcount", dtItem.Rows.Count)
             ElseIf paramData("masttype") = "LR" Then
                 dtItem = New OPBillBLL().GetBillItem(paramData("rpcslno"), paramData("outlet"))
                 If dtItem.Rows.Count > 0 Then
                     For a = 0 To dtItem.Rows.Count - 1
-                        wsum = wsum + Convert.ToDouble(dtItem.Rows(a)("REFUNDAMT").ToString)
+                        refundSum = refundSum + Convert.ToDouble(dtItem.Rows(a)("REFUNDAMT").ToString)
                     Next
-                    If wsum <= 0 Then
+                    If refundSum <= 0 Then
                         dictData.Add("refcount", "0")
                     Else
                         dictData.Add("refcount", "1")
@@ -37,7 +37,7 @@ Partial Public Class OP_ConsolidateRefund
             End If
             validationData = dictData
         Catch ex As Exception
-            bf.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
+            genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
             validationData = Nothing
         End Try
         Return validationData
@@ -46,27 +46,27 @@ Partial Public Class OP_ConsolidateRefund
     <WebMethod()> _
     Public Shared Function SaveRefundConsole(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
         Dim dictData As New Dictionary(Of String, String)
-        Dim bc As New OPConsolidateRefundBLL
+        Dim consolidateBll As New OPConsolidateRefundBLL
         Dim bReturn As Dictionary(Of String, String)
         Dim bSaved As Boolean = False
         Dim dtRefund As New DataTable
         Dim lstOPConsolidateRefund As New List(Of OPConsolidateRefundDto)
-        Dim obj As New ApplogDto
-        Dim bf As New GenFunction
+        Dim applog As New ApplogDto
+        Dim genFun As New GenFunction
         Try
 
             Dim arrOPRefund As String() = paramData("consrefmast").ToString.Split(",")
-            Dim dtFromDate As DateTime
+            Dim refundDate As DateTime
             Dim sDate As String
-            Dim dtTodate As DateTime
+            Dim creditFromDate As DateTime
 
             Dim opRefund As New OPConsolidateRefundDto
-            opRefund.ROC_SLNO = bc.GetOPRefundSlNo(Date.Now.Year, arrOPRefund(27)).Remove(0, 2).Insert(0, arrOPRefund(27))
-            opRefund.RO_NO = bc.GetRefundNo(arrOPRefund(15), arrOPRefund(1))
+            opRefund.ROC_SLNO = consolidateBll.GetOPRefundSlNo(Date.Now.Year, arrOPRefund(27)).Remove(0, 2).Insert(0, arrOPRefund(27))
+            opRefund.RO_NO = consolidateBll.GetRefundNo(arrOPRefund(15), arrOPRefund(1))
             opRefund.ROC_CACR = arrOPRefund(1)
             sDate = arrOPRefund(2) + " " + TimeOfDay.ToString("hh:mm:ss tt")
-            bf.ConvertToDate(sDate, dtFromDate, "dd/MM/yyyy hh:mm:ss tt")
-            opRefund.ROD_DATE = dtFromDate
+            genFun.ConvertToDate(sDate, refundDate, "dd/MM/yyyy hh:mm:ss tt")
+            opRefund.ROD_DATE = refundDate
             opRefund.ROC_CANCEL = arrOPRefund(3)
             opRefund.RON_GROSS = Val(arrOPRefund(4))
             opRefund.RON_DISCOUNT = Val(arrOPRefund(5))
@@ -86,7 +86,7 @@ Partial Public Class OP_ConsolidateRefund
             opRefund.ROC_CHQNO = arrOPRefund(19).Replace("$*$", ",")
             sDate = arrOPRefund(20)
             Dim dateChequeDate As DateTime
-            bf.ConvertToDate(sDate, dateChequeDate, "dd/MM/yyyy")
+            genFun.ConvertToDate(sDate, dateChequeDate, "dd/MM/yyyy")
             opRefund.ROD_CHQDATE = dateChequeDate
             opRefund.ROC_ACCNO = arrOPRefund(21).Replace("$*$", ",")
             opRefund.ROC_BANKNAME = arrOPRefund(22).Replace("$*$", ",")
@@ -94,7 +94,7 @@ Partial Public Class OP_ConsolidateRefund
             opRefund.ROC_CARDNAME = arrOPRefund(24).Replace("$*$", ",")
             sDate = arrOPRefund(25)
             Dim dateExpireDate As DateTime
-            bf.ConvertToDate(sDate, dateExpireDate, "dd/MM/yyyy")
+            genFun.ConvertToDate(sDate, dateExpireDate, "dd/MM/yyyy")
             opRefund.ROD_EXPDATE = dateExpireDate
             opRefund.OPC_REMARKS = arrOPRefund(26).Replace("$*$", ",")
             opRefund.MH_CODE = arrOPRefund(27)
@@ -119,15 +119,15 @@ Partial Public Class OP_ConsolidateRefund
                 opcreditlimit.DetailsType = "UpdateCreditLimit"
                 opcreditlimit.CREDIT_GIVEN = Val(arrOPRefund(14))
                 sDate = paramData("fromdate").ToString + " " + TimeOfDay.ToString("hh:mm:ss tt")
-                bf.ConvertToDate(sDate, dtTodate, "dd/MM/yyyy hh:mm:ss tt")
-                opcreditlimit.FROM_DATE = dtTodate
+                genFun.ConvertToDate(sDate, creditFromDate, "dd/MM/yyyy hh:mm:ss tt")
+                opcreditlimit.FROM_DATE = creditFromDate
                 opcreditlimit.PT_NO = paramData("ptno").ToString
                 opcreditlimit.CU_CODE = paramData("cucode").ToString
                 opcreditlimit.MH_CODE = arrOPRefund(27)
                 lstOPConsolidateRefund.Add(opcreditlimit)
             End If
 
-            dtRefund = bc.GetRefundSlno(arrOPRefund(7), arrOPRefund(1))
+            dtRefund = consolidateBll.GetRefundSlno(arrOPRefund(7), arrOPRefund(1))
             If dtRefund.Rows.Count > 0 Then
                 For a As Integer = 0 To dtRefund.Rows.Count - 1
                     Dim billtype As String = dtRefund.Rows(a)("billtype").ToString
@@ -146,13 +146,13 @@ Partial Public Class OP_ConsolidateRefund
                     End If
                 Next
             End If
-            bSaved = bc.SaveOPBillRefund(lstOPConsolidateRefund, obj, "S")
+            bSaved = consolidateBll.SaveOPBillRefund(lstOPConsolidateRefund, applog, "S")
             Dim roc_slno = From roc In lstOPConsolidateRefund Where roc.DetailsType = "Saved" Select slno = roc.ROC_SLNO
             dictData.Add("success", bSaved)
             dictData.Add("rocslno", roc_slno(0))
             bReturn = dictData
         Catch ex As Exception
-            bf.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
+            genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
             bReturn = Nothing
         End Try
         Return bReturn
@@ -160,31 +160,31 @@ Partial Public Class OP_ConsolidateRefund
 
     Protected Sub btnView_ServerClick(sender As Object, e As System.EventArgs) Handles btnView.ServerClick
         Dim dtLoad As New DataTable
-        Dim obj As New OPConsolidateRefundBLL
-        Dim statustype As String
-        Dim d1, p1, t1 As Decimal
+        Dim consolidateBll As New OPConsolidateRefundBLL
+        Dim copaydedSplit As String
+        Dim discount, discountPercent, gross As Decimal
         Dim outldec As Decimal
-        Dim hospaddobj As New HospitalDto
-        Dim hospdecobj As New HospitalBLL
+        Dim hospDto As New HospitalDto
+        Dim hospBll As New HospitalBLL
         Dim criteria As New Criteria
-        Dim bf As New GenFunction
+        Dim genFun As New GenFunction
         Try
-            hospaddobj = hospdecobj.Retrieve(criteria)(0)
-            outldec = Convert.ToDecimal(hospaddobj.HospitalDecimal)
-            dtLoad = obj.LoadRefund(hdnrocslno.Value)
+            hospDto = hospBll.Retrieve(criteria)(0)
+            outldec = Convert.ToDecimal(hospDto.HospitalDecimal)
+            dtLoad = consolidateBll.LoadRefund(hdnrocslno.Value)
             If dtLoad.Rows.Count > 0 Then
                 txtbillno.Value = dtLoad.Rows(0)("OP_NO").ToString
                 Dim sdate As String = CDate(dtLoad.Rows(0)("OPD_DATE").ToString()).ToString("dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
-                Dim d As Date
-                bf.ConvertToDate(sdate, d, "dd/MM/yyyy hh:mm:ss tt")
-                txtbilldate.Value = d.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+                Dim billDate As Date
+                genFun.ConvertToDate(sdate, billDate, "dd/MM/yyyy hh:mm:ss tt")
+                txtbilldate.Value = billDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                 hidOpdate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                 ddlBill.SelectedValue = dtLoad.Rows(0)("OPC_CACR").ToString
                 lblpatientno.InnerText = dtLoad.Rows(0)("pt_no").ToString
                 ptname.InnerText = dtLoad.Rows(0)("sac_alias").ToString + " " + dtLoad.Rows(0)("PTC_PTNAME").ToString
                 gender.InnerText = dtLoad.Rows(0)("PTC_SEX").ToString
-                Dim age1 As String = dtLoad.Rows(0)("ages").ToString
-                age.InnerText = age1.Substring(0, age1.Length - 1) + " "
+                Dim ages As String = dtLoad.Rows(0)("ages").ToString
+                age.InnerText = ages.Substring(0, ages.Length - 1) + " "
                 doctor.InnerText = dtLoad.Rows(0)("DOC_NAME").ToString
                 hdndocode.Value = dtLoad.Rows(0)("do_code").ToString
                 customer.InnerText = dtLoad.Rows(0)("CUC_NAME").ToString
@@ -197,26 +197,26 @@ Partial Public Class OP_ConsolidateRefund
                 hdnopcslno.Value = dtLoad.Rows(0)("OPC_SLNO").ToString
                 hdnroccancel.Value = dtLoad.Rows(0)("ROC_CANCEL").ToString
                 lblrefundno.InnerText = dtLoad.Rows(0)("RO_NO").ToString
-                Dim strRodDate As String = bf.GetDateString(CDate(dtLoad.Rows(0)("ROD_DATE")), "dd/MM/yyyy")
+                Dim strRodDate As String = genFun.GetDateString(CDate(dtLoad.Rows(0)("ROD_DATE")), "dd/MM/yyyy")
                 lblrefunddate.InnerText = strRodDate
                 ddlrefundtype.SelectedValue = dtLoad.Rows(0)("ROC_CACR").ToString
                 txtremarks.Value = dtLoad.Rows(0)("opc_remarks").ToString
                 lblGGrossAmt.InnerText = FormatNumber(dtLoad.Rows(0)("RON_GROSS").ToString, Convert.ToInt32(outldec), , , False)
                 lblGDiscount.InnerText = FormatNumber(dtLoad.Rows(0)("RON_DISCOUNT").ToString, Convert.ToInt32(outldec), , , False)
                 lblGNetAmount.InnerText = FormatNumber(dtLoad.Rows(0)("RON_NETAMT").ToString, Convert.ToInt32(outldec), , , False)
-                t1 = dtLoad.Rows(0)("RON_GROSS").ToString
-                d1 = dtLoad.Rows(0)("RON_DISCOUNT").ToString
-                p1 = 0
-                If t1 > 0 Then
-                    p1 = (d1 / t1) * 100
+                gross = dtLoad.Rows(0)("RON_GROSS").ToString
+                discount = dtLoad.Rows(0)("RON_DISCOUNT").ToString
+                discountPercent = 0
+                If gross > 0 Then
+                    discountPercent = (discount / gross) * 100
                 Else
-                    p1 = 0
+                    discountPercent = 0
                 End If
-                lblGDiscPer.InnerText = FormatNumber(p1, 2, , , )
+                lblGDiscPer.InnerText = FormatNumber(discountPercent, 2, , , )
                 lblGTaxAmount.InnerText = FormatNumber(dtLoad.Rows(0)("RON_TOTTAX").ToString, Convert.ToInt32(outldec), , , False)
 
-                statustype = dtLoad.Rows(0)("ROC_COPAYDED_SPLIT").ToString
-                If statustype = "Y" Then
+                copaydedSplit = dtLoad.Rows(0)("ROC_COPAYDED_SPLIT").ToString
+                If copaydedSplit = "Y" Then
                     lblGDeduct.InnerText = FormatNumber(dtLoad.Rows(0)("RON_TOTDEDUCT").ToString, Convert.ToInt32(outldec), , , False)
                     lblGCoPayment.InnerText = FormatNumber(dtLoad.Rows(0)("RON_TOTCOPAYMENT").ToString, Convert.ToInt32(outldec), , , False)
                     txttopcreditamnt.InnerText = FormatNumber(dtLoad.Rows(0)("RON_COPAYDED_CREDIT").ToString, Convert.ToInt32(outldec), , , False)
@@ -255,15 +255,15 @@ Partial Public Class OP_ConsolidateRefund
                 End If
                 btnSave.Visible = False
                 hdnedit.Value = "D"
-                bf.RunScript(Me, "SearchBillMast(); ", False)
+                genFun.RunScript(Me, "SearchBillMast(); ", False)
                 If Val(txttopcreditamnt.InnerText) > 0 Then
-                    bf.RunScript(Me, "$('.topupclass').show(); ", True)
+                    genFun.RunScript(Me, "$('.topupclass').show(); ", True)
                 Else
-                    bf.RunScript(Me, "$('.topupclass').hide(); ", True)
+                    genFun.RunScript(Me, "$('.topupclass').hide(); ", True)
                 End If
             End If
         Catch ex As Exception
-            bf.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
+            genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
