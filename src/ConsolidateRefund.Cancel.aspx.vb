@@ -7,7 +7,7 @@ Imports System.Web.Services.Protocols
 
 
 Partial Class OP_ConsolidateRefund
-    Inherits System.Web.UI.Page    'OBJECT FOR ErrorLog FILES
+    Inherits System.Web.UI.Page
 
 
     Public Shared Function GetRefundDetailBilllist(ByVal rocslno As String, ByVal type As String, ByVal billslno As String, Optional billtype As String = "", Optional taxEnabled As String = "") As String
@@ -129,23 +129,22 @@ Partial Class OP_ConsolidateRefund
         Dim counter As Integer = 0
         Dim success As Boolean = False
         Dim DetailsList As New List(Of OPConsolidateRefundDto)
-        Dim CancelDT As New DataTable
         Dim _applog As New ApplogDto
         Dim ds As DataTable
         Dim closedate As String = "0"
         Try
-            Dim applogFields() As String = paramData("applog").ToString.Split((","))
+            Dim applogFields() As String = paramData("applog").Split(",")
             Dim receiptMastDto, creditLimitDto, cancelDto As OPConsolidateRefundDto
             cancelDto = New OPConsolidateRefundDto
-            cancelDto.ROC_SLNO = paramData("rocslno").ToString
-            cancelDto.ROC_CACR = _opConCancelBll.LoadRefund(paramData("rocslno").ToString).Rows(0)("ROC_CACR").ToString
-            Dim chk As String = _opConCancelBll.BackDaysEditing(paramData("rocslno").ToString)
+            cancelDto.ROC_SLNO = paramData("rocslno")
+            cancelDto.ROC_CACR = _opConCancelBll.LoadRefund(paramData("rocslno")).Rows(0)("ROC_CACR").ToString
+            Dim chk As String = _opConCancelBll.BackDaysEditing(paramData("rocslno"))
             If chk <> Nothing Then
                 results.Add("success", False)
                 results.Add("Msg", chk)
                 Return results
             Else
-                closedate = _opConCancelBll.GetOPdaycloseOPBillRefund(paramData("rocslno").ToString, HttpContext.Current.Session.Item("OpCounter"))
+                closedate = _opConCancelBll.GetOPdaycloseOPBillRefund(paramData("rocslno"), HttpContext.Current.Session.Item("OpCounter"))
                 If Convert.ToInt32(closedate) > 0 Then
                     results.Add("success", False)
                     results.Add("Msg", "Cannot cancel this bill. User wise cash close/Day close had done")
@@ -161,7 +160,7 @@ Partial Class OP_ConsolidateRefund
                 creditLimitDto = New OPConsolidateRefundDto
                 creditLimitDto.DetailsType = "UpdateCreditLimit"
                 creditLimitDto.CREDIT_GIVEN = applogFields(14)
-                Dim creditDateStr As String = applogFields(12).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
+                Dim creditDateStr As String = applogFields(12) & " " & TimeOfDay.ToString("hh:mm:ss tt")
                 _genFun.ConvertToDate(creditDateStr, CancelDate, "dd/MM/yyyy hh:mm:ss tt")
                 creditLimitDto.FROM_DATE = CancelDate
                 creditLimitDto.PT_NO = applogFields(6)
@@ -172,7 +171,7 @@ Partial Class OP_ConsolidateRefund
 
             _applog.APC_MODULE = "OP"
             _applog.APC_DOCNO = applogFields(0)
-            Dim billdatestr As String = applogFields(1).ToString() & " " & TimeOfDay.ToString("hh:mm:ss tt")
+            Dim billdatestr As String = applogFields(1) & " " & TimeOfDay.ToString("hh:mm:ss tt")
             _genFun.ConvertToDate(billdatestr, billDate, "dd/MM/yyyy hh:mm:ss tt")
 
             _applog.APD_DOCDATE = billDate
@@ -192,11 +191,11 @@ Partial Class OP_ConsolidateRefund
 
             receiptMastDto = New OPConsolidateRefundDto
             receiptMastDto.DetailsType = "UpdateRefundRecieptMast"
-            receiptMastDto.ROC_SLNO = paramData("rocslno").ToString
+            receiptMastDto.ROC_SLNO = paramData("rocslno")
             receiptMastDto.RFC_CANCEL = "C"
             DetailsList.Add(receiptMastDto)
 
-            ds = _opConCancelBll.LoadRecieptRfslno(paramData("rocslno").ToString)
+            ds = _opConCancelBll.LoadRecieptRfslno(paramData("rocslno"))
             If ds.Rows.Count > 0 Then
                 For counter = 0 To ds.Rows.Count - 1
                     Dim detailDto As New OPConsolidateRefundDto
@@ -208,12 +207,12 @@ Partial Class OP_ConsolidateRefund
             End If
             Dim billMastDto As New OPConsolidateRefundDto
             billMastDto.DetailsType = "UpdateRefundBillMast"
-            billMastDto.ROC_SLNO = paramData("rocslno").ToString
+            billMastDto.ROC_SLNO = paramData("rocslno")
             billMastDto.RFC_CANCEL = "C"
             DetailsList.Add(billMastDto)
 
 
-            ds = _opConCancelBll.LoadBillRfslno(paramData("rocslno").ToString)
+            ds = _opConCancelBll.LoadBillRfslno(paramData("rocslno"))
             If ds.Rows.Count > 0 Then
                 For counter = 0 To ds.Rows.Count - 1
                     Dim detailDto As New OPConsolidateRefundDto
@@ -281,8 +280,8 @@ Partial Class OP_ConsolidateRefund
 
 
         Try
-            Dim LabCancelSlnos As String() = paramData("labslno").ToString().Split(",")
-            Dim OpCancelSlnos As String() = paramData("opslno").ToString().Split(",")
+            Dim LabCancelSlnos As String() = paramData("labslno").Split(",")
+            Dim OpCancelSlnos As String() = paramData("opslno").Split(",")
             Dim cancelled As Boolean = False
             For Each OpLabSlno As String In LabCancelSlnos
                 Dim OPdto As New OPConsolidateRefundDto
@@ -320,14 +319,8 @@ Partial Class OP_ConsolidateRefund
     Public Sub CheckRights()
         Try
             Dim _userRightsDto As New UserRightsDto
-            Dim _userRightsBLL As New MenuBLL
-            Dim _dt As New DataTable()
-
-            Dim sbValidation As New Text.StringBuilder
-            Dim str As String = ""
             Dim _userBll As New UserProfileBLL
 
-            Dim ret As DataTable
             _userRightsDto = _userBll.GetUserRightsByUniqueid(Session.Item("UserCode"), "OP", "CONSOLIDATEDREFUND", Session.Item("HoCode"))
 
 
@@ -350,12 +343,8 @@ Partial Class OP_ConsolidateRefund
         Dim results As New Dictionary(Of String, String)
         Dim _OpAdvancebll As New OPAdvanceBLL
         Dim _genFun As New GenFunction
-        Dim Swipecode As String = ""
         Try
-            Dim SwCode As String = paramData("SwCode")
-
-            Swipecode = _OpAdvancebll.GetDefaultSwipemachine(SwCode)
-            results.Add("Bkc_Code", Swipecode)
+            results.Add("Bkc_Code", _OpAdvancebll.GetDefaultSwipemachine(paramData("SwCode")))
             Return results
 
         Catch ex As Exception

@@ -234,7 +234,6 @@ Partial Public Class OP_ConsolidateRefund
     Public Shared Function GetDetil(paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
 
         Dim ReLoadData As New Dictionary(Of String, String)
-        Dim Consolerefund As New OPConsolidateRefundBLL
         Dim arrBillDetail As New ArrayList()
         Dim genFun As New GenFunction
         Try
@@ -269,7 +268,6 @@ Partial Public Class OP_ConsolidateRefund
 
 
         Dim ReLoadData As New Dictionary(Of String, String)
-        Dim Consolerefund As New OPConsolidateRefundBLL
         Dim genFun As New GenFunction
         Try
 

@@ -37,9 +37,8 @@ Partial Public Class OP_ConsolidateRefund
             hospitaldecimal = Convert.ToDecimal(dtoHospital.HospitalDecimal)
             ''load currency format
             Dim dt As New DataTable
-            Dim TotGro, TotDisc, TotNet, TotLabGro, TotLabDisc, TotLabNet, Totoparefund, Totlabrefund, Total, taxrow, Tottax, copay, deduct As Double
+            Dim TotGro, TotDisc, TotNet, TotLabGro, TotLabDisc, TotLabNet, Totoparefund, Totlabrefund, deduct As Double
             Dim Totrefund As Double = 0
-            Dim gridtaxrow As Double = 0
             Dim NonInsuredAmt As Double = 0
             Dim TotRFN_TOTTAXCR As Decimal = 0
             Dim TotRFN_TOTTAXCH As Decimal = 0
@@ -51,7 +50,6 @@ Partial Public Class OP_ConsolidateRefund
             TotLabNet = 0
             Totoparefund = 0
             Totlabrefund = 0
-            Tottax = 0
             dt = BLLConsolidate.LoadConsoleRefund(paramData("rocslno"))
             strCTrefund.AppendLine("<table border='0' id='tblsplit' cellpadding='4' cellspacing='0' class='CommonTable dataTable' style='margin-left: 0px; width:100% !important;'>")
             strCTrefund.AppendLine("<thead><tr role='row'> <th class='TAL W2'>Sl#</th><th style='text-align:left'>Procedure</th>")
@@ -88,9 +86,6 @@ Partial Public Class OP_ConsolidateRefund
                     TotRFN_TOTTAXCR += Convert.ToDouble(IIf(dt.Rows(i)("RFN_TOTTAXCR").ToString() <> "", dt.Rows(i)("RFN_TOTTAXCR").ToString(), "0.00"))
                     TotRFN_TOTTAXCH += Convert.ToDouble(IIf(dt.Rows(i)("RFN_TOTTAXCH").ToString() <> "", dt.Rows(i)("RFN_TOTTAXCH").ToString(), "0.00"))
                 Next
-                Total = TotGro + TotLabGro
-                Tottax = TotDisc + TotLabDisc
-                taxrow = Totoparefund + Totlabrefund
                 strCTrefund.AppendLine("<tr><td></td><td class='TAL W2' style ='text-align :right ; margin-right :1%;'>")
                 strCTrefund.AppendLine("<span style='font-weight: bold;font-size: 13px;'>Grand Total </span></td>")
                 strCTrefund.AppendLine("<td class='TAR W10 Tot'><span class ='Tot'> " & FormatNumber(TotGro, Convert.ToInt32(hospitaldecimal), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</span></td><td class='TAR W10 Tot'><span class ='Tot'>" & FormatNumber(TotDisc, Convert.ToInt32(hospitaldecimal), TriState.UseDefault, TriState.UseDefault, TriState.False) & "</span></td>")
@@ -115,7 +110,7 @@ Partial Public Class OP_ConsolidateRefund
             dictConsolidateRefund.Add("billmast", CType(listConsolidate.Item(0), String))
             dictConsolidateRefund.Add("billdtl", strBilldetail)
             dictConsolidateRefund.Add("ConsoleBill", strCTrefund.ToString)
-            dictConsolidateRefund.Add("rocslno", CType(paramData("rocslno"), String))
+            dictConsolidateRefund.Add("rocslno", paramData("rocslno"))
             dictConsolidateRefund.Add("billno", CType(listConsolidate.Item(1), String))
             Return dictConsolidateRefund
 
@@ -135,10 +130,8 @@ Partial Public Class OP_ConsolidateRefund
     ''' </summary>
     <WebMethod()>
     Public Shared Function GetFilterDetails(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
-        Dim BLLIPConsolidate As New OPConsolidateRefundBLL
         Dim listConsolidate, listDetail As New ArrayList
         Dim listConsoleBill As ArrayList
-        Dim sbfh As New System.Text.StringBuilder
         Dim dtoHospital As New HospitalDto
         Dim bllHospital As New HospitalBLL
         Dim criHospital As New Criteria

@@ -97,14 +97,8 @@ Partial Class OP_ConsolidateRefund
         Dim _paramlist As New ArrayList
         Dim DictRet As New Dictionary(Of String, String)
         Dim consolrfbll As New OPConsolidateRefundBLL
-        Dim OPBLL As New OPAdvanceBLL
         Dim _gendt As New DataTable
         Dim sbPartialSave As New StringBuilder
-        Dim gridtext As New StringBuilder
-        Dim blist As New List(Of OPBillDto)
-        Dim blistnew As New List(Of OPBillDto)
-        Dim finy As String = ""
-        Dim compname As String = ""
         Dim icount As Integer = 0
         Dim _settingBll As New SettingsBLL
         Dim _hospsetDto As New HospitalSettingsDto
@@ -113,10 +107,10 @@ Partial Class OP_ConsolidateRefund
 
         Dim _genFun As New GenFunction
         Try
-            stropno = paramData("opno").ToString.PadLeft(6, "0"c)
+            stropno = paramData("opno").PadLeft(6, "0"c)
             _gendt = consolrfbll.GetPatientDetails(stropno, paramData("opcacr"), paramData("opddate"), paramData("mhcode"))
             If _gendt.Rows.Count > 0 Then
-                DictRet.Add("opno", stropno.ToString())
+                DictRet.Add("opno", stropno)
                 If _gendt.Rows(0).Item("PtPhoto").ToString <> "" Then
                     DictRet.Add("photo", _hospsetDto.WebImagePath + "/PatientPhoto/" + _gendt.Rows(0).Item("PtPhoto").ToString)
                 Else

@@ -254,9 +254,9 @@ Partial Class OP_ConsolidateRefund
             ' number, bill type, bill serial.
             arrBill.Add(str.ToString())
             ' When no rows are found, the number, type and serial are empty strings, not Nothing.
-            arrBill.Add(billnumber.ToString())
-            arrBill.Add(billname.ToString())
-            arrBill.Add(billslno.ToString())
+            arrBill.Add(billnumber)
+            arrBill.Add(billname)
+            arrBill.Add(billslno)
             Return arrBill
         Catch ex As Exception
             ' The error is logged with the request URL. Callers must handle a Nothing return

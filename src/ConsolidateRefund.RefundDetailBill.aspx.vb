@@ -66,7 +66,7 @@ Partial Class OP_ConsolidateRefund
                     End If
                     sbdoc.AppendLine("<th class='TAC'>Insured</th>")
                     sbdoc.AppendLine("</tr></thead><tbody>")
-                    dtDetail = consolidateBll.GetRefundreceiptDetail(lsrfslno.ToString, billno, opcslno)
+                    dtDetail = consolidateBll.GetRefundreceiptDetail(lsrfslno, billno, opcslno)
                     If dtDetail.Rows.Count > 0 Then
                         For j As Integer = 0 To dtDetail.Rows.Count - 1
                             sbdoc.AppendLine("<tr> <td class='TAL'>" & (j + 1).ToString & "</td>")
@@ -103,7 +103,7 @@ Partial Class OP_ConsolidateRefund
                         sbdoc.AppendLine("<th class='TAR'>Tax %</th><th class='TAR'>Tax-Cash</th><th class='TAR'>Tax-Credit</th>")
                     End If
                     sbdoc.AppendLine("<th class='TAC'>Insured</th></tr></thead><tbody>")
-                    dtDetail = consolidateBll.GetRefundBillDetail(lsrlslno.ToString, billno, opcslno)
+                    dtDetail = consolidateBll.GetRefundBillDetail(lsrlslno, billno, opcslno)
                     If dtDetail.Rows.Count > 0 Then
                         For k As Integer = 0 To dtDetail.Rows.Count - 1
                             sbdoc.AppendLine("<tr> <td class='TAL'>" & (k + 1).ToString & "</td><td class='TAL'>" & dtDetail.Rows(k)("RF_NO").ToString)
@@ -134,7 +134,7 @@ Partial Class OP_ConsolidateRefund
             sbdoc.AppendLine("</tbody></table>")
 
             lvList.Add(sbdoc.ToString)
-            lvList.Add(lsrfslno.ToString & "," & lsrlslno)
+            lvList.Add(lsrfslno & "," & lsrlslno)
 
             Return lvList
         Catch ex As Exception

@@ -12,7 +12,6 @@ Partial Public Class OP_ConsolidateRefund
     Public Shared Function FindRefund(ByVal paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
         Dim dictData As New Dictionary(Of String, String)
         Dim validationData As Dictionary(Of String, String)
-        Dim bc As New OPConsolidateRefundBLL
         Dim billRefundBll As New BillRefundBLL
         Dim dtItem As New DataTable
         Dim genFun As New GenFunction
@@ -55,7 +54,7 @@ Partial Public Class OP_ConsolidateRefund
         Dim genFun As New GenFunction
         Try
 
-            Dim arrOPRefund As String() = paramData("consrefmast").ToString.Split(",")
+            Dim arrOPRefund As String() = paramData("consrefmast").Split(",")
             Dim refundDate As DateTime
             Dim sDate As String
             Dim creditFromDate As DateTime

@@ -18,9 +18,6 @@ Namespace Cylaza.Mediware.CAS.Core
         Public Property Delete As Boolean
     End Class
 
-    Public Class OPBillDto
-    End Class
-
     Public Class AssemblyInfo
         Public Shared Function GetVersionNumber() As String
             Return GetType(AssemblyInfo).Assembly.GetName().Version.ToString()

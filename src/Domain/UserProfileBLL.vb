@@ -17,9 +17,6 @@ Namespace Cylaza.Mediware.CAS.Domain
 
     End Class
 
-    Public Class MenuBLL
-    End Class
-
     ''' <summary>Swipe machines and discount authorities of the advance and refund screens.</summary>
     Public Class OPAdvanceBLL
 
