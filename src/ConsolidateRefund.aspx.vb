@@ -305,41 +305,11 @@ Partial Public Class OP_ConsolidateRefund
     '''</remarks>
     Protected WithEvents gender As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
-    ''' <summary>
-    ''' Like the fields below it, this object is created once for each page instance and therefore
-    ''' once for each request. It is never shared between users or between postbacks.
-    ''' </summary>
     Private _SettingsBLL As New SettingsBLL()
-    ''' <summary>
-    ''' This starts as a new object rather than Nothing, so reading its members is safe from
-    ''' construction onward. Until something loads real settings into it, its values are whatever
-    ''' the HospitalSettingsDto constructor leaves.
-    ''' </summary>
     Private _HospSettingDto As HospitalSettingsDto = New HospitalSettingsDto()
-    ''' <summary>
-    ''' A Dim at class level in Visual Basic declares a Private field, so this has the same access
-    ''' as the two fields above. It is created afresh for each request, like they are.
-    ''' </summary>
     Dim OPRefundBLL As New OPRefundBLL
-    ''' <summary>
-    ''' This is also a Private field created for each request, so nothing stored on it survives into
-    ''' a later postback.
-    ''' </summary>
     Dim _genFun As New GenFunction
 
-    ''' <summary>
-    ''' This starts at zero on every request, because a new page object is built for each request,
-    ''' postbacks included. A value set here during one request is gone by the next postback unless
-    ''' it is written somewhere that is sent back, such as a hidden field or view state.
-    ''' </summary>
     Private decimalCount As Decimal
-
-    ''' <summary>
-    ''' The runtime builds the page from this class through a public constructor with no parameters,
-    ''' so this signature must stay. The field initializers above run inside it before its body, so
-    ''' every object they create already exists when Init and Load start.
-    ''' </summary>
-    Public Sub New()
-    End Sub
 
 End Class
